@@ -105,12 +105,12 @@ Public Class OpticsDevice
                     USB_I2C.Read(buf, 0, 1)
 
                     ' Stored by register address, not by position: IntAdd 10 with BytesToRead 3
-                    ' fills indexes 10 to 12. IntAdd is incremented after the last byte too, so
-                    ' IntAdd + BytesToRead must stay at most 255 or the Byte overflows.
+                    ' fills indexes 10 to 12. IntAdd + BytesToRead must stay at most 256 or the Byte
+                    ' overflows.
                     ReceLine(IntAdd) = buf(0)
 
-                    IntAdd = IntAdd + 1
                     I = I + 1
+                    If I < BytesToRead Then IntAdd = IntAdd + 1
 
                     Threading.Thread.Sleep(6)
                 End While
@@ -191,8 +191,8 @@ Public Class OpticsDevice
 
                     ReceLine(IntAdd) = buf(0)
 
-                    IntAdd = IntAdd + 1
                     I = I + 1
+                    If I < BytesToRead Then IntAdd = IntAdd + 1
 
                     Threading.Thread.Sleep(15)
                 End While
