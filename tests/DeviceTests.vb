@@ -23,6 +23,9 @@ Public Class DeviceTests
             Form.CountUpDown.Value = 1
             Form.ReadButton.PerformClick()
             Assert.Equal("40: 5C" & vbCrLf & "Status: 01", Form.OutputTextBox.Text)
+            Form.QSFPButton.PerformClick()
+            Form.WriteButton.PerformClick()
+            Assert.Equal("Status: F0", Form.OutputTextBox.Text)
         End Using
     End Sub
 
