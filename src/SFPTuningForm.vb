@@ -6,7 +6,7 @@ Public Class SFPTuningForm
 
     ' The device choice runs SFP A0h, SFP A2h, STARpod: DevID is its index \ 2 and
     ' SFPDevAddress its index Mod 2.
-    Private Sub ReadButton_Click(sender As Object, e As EventArgs) Handles ReadButton.Click, WriteButton.Click
+    Private Sub ReadWriteButton_Click(sender As Object, e As EventArgs) Handles ReadButton.Click, WriteButton.Click
         Dim ReadWrite As Byte = If(sender Is WriteButton, 1, 0)
         Dim ReceLine = DLLWrapper.Wrapper_AccessDevice(DeviceComboBox.SelectedIndex \ 2, ReadWrite, DeviceComboBox.SelectedIndex Mod 2, 0, RegisterUpDown.Value, ValueUpDown.Value, CountUpDown.Value)
         Dim Output = ""
