@@ -13,8 +13,8 @@ Public Class SFPTuningForm
 
         If ReadWrite = 0 Then
             ' Count 0 reads all 256 registers from address 0.
-            Dim First As Integer = If(CountUpDown.Value = 0, 0, RegisterUpDown.Value)
-            Dim Count As Integer = If(CountUpDown.Value = 0, 256, CountUpDown.Value)
+            Dim First As Integer = RegisterUpDown.Value, Count As Integer = CountUpDown.Value
+            If Count = 0 Then First = 0 : Count = 256
             For Address = First To First + Count - 1
                 Output &= String.Format("{0:X2}: {1:X2}", Address, ReceLine(Address)) & vbCrLf
             Next

@@ -10,7 +10,8 @@ Public Module WmiStandIn
     Public Class WmiService
         Public Function ExecQuery(Query As String) As Object
             Return From Entry In Split(Environ("SERIAL_PORTS"), ";") Where Entry <> ""
-                   Select New With {.PNPDeviceID = Entry.Split("="c)(0), .DeviceID = Entry.Split("="c)(1)}
+                   Let Parts = Entry.Split("="c)
+                   Select New With {.PNPDeviceID = Parts(0), .DeviceID = Parts(1)}
         End Function
     End Class
 End Module
