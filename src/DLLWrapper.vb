@@ -30,7 +30,10 @@ Public Class DLLWrapper
             Application.Exit()
             Return
         End If
-        OpticsDeviceObject.InitDevice(StarPodComPort)
+        If OpticsDeviceObject.InitDevice(StarPodComPort) = 1 Then
+            MsgBox("Opening the STARpod's port " & StarPodComPort & " failed.  Please ensure that no other program is using it.", MsgBoxStyle.Critical)
+            Application.Exit()
+        End If
     End Sub
 
     Public Shared Sub Wrapper_SetAllSwitchesToSFP()
