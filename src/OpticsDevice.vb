@@ -5,6 +5,7 @@ Public Class OpticsDevice
     '**************************************************************************************
 
     Dim USB_I2C As New IO.Ports.SerialPort()
+    Dim Waited As New Stopwatch()
 
 
     ''' <summary>
@@ -57,10 +58,11 @@ Public Class OpticsDevice
                     ' and writes the even one, following the I2C read/write bit.
                     USB_I2C.Write(buf, 0, 4)
 
-                    ' Waits for the reply byte so the Read below takes it at once instead of
-                    ' waiting on ReadTimeout.
+                    ' Waits for the reply byte so the Read below takes it at once; with no reply
+                    ' within ReadTimeout, the Read times out.
+                    Waited.Restart()
                     Do
-                    Loop Until USB_I2C.BytesToRead >= 1
+                    Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
                     USB_I2C.Read(buf, 0, 1)
 
@@ -81,8 +83,9 @@ Public Class OpticsDevice
 
                 USB_I2C.Write(buf, 0, 4)
 
+                Waited.Restart()
                 Do
-                Loop Until USB_I2C.BytesToRead >= 1
+                Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
                 USB_I2C.Read(buf, 0, 1)
 
@@ -99,8 +102,9 @@ Public Class OpticsDevice
 
                     USB_I2C.Write(buf, 0, 4)
 
+                    Waited.Restart()
                     Do
-                    Loop Until USB_I2C.BytesToRead >= 1
+                    Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
                     USB_I2C.Read(buf, 0, 1)
 
@@ -137,8 +141,9 @@ Public Class OpticsDevice
 
                     USB_I2C.Write(buf, 0, 4)
 
+                    Waited.Restart()
                     Do
-                    Loop Until USB_I2C.BytesToRead >= 1
+                    Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
                     USB_I2C.Read(buf, 0, 1)
 
@@ -164,8 +169,9 @@ Public Class OpticsDevice
                 buf(3) = 1      '1 byte read
 
                 USB_I2C.Write(buf, 0, 4)
+                Waited.Restart()
                 Do
-                Loop Until USB_I2C.BytesToRead >= 1
+                Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
                 USB_I2C.Read(buf, 0, 1)
 
                 Threading.Thread.Sleep(15)
@@ -184,8 +190,9 @@ Public Class OpticsDevice
 
                     USB_I2C.Write(buf, 0, 4)
 
+                    Waited.Restart()
                     Do
-                    Loop Until USB_I2C.BytesToRead >= 1
+                    Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
                     USB_I2C.Read(buf, 0, 1)
 
@@ -210,8 +217,9 @@ Public Class OpticsDevice
             buf(3) = 1              'one byte at a time
             buf(4) = DataToWrite    'user entry from function call (stands in for "x" 1 - 15 set coupling coeff
             USB_I2C.Write(buf, 0, 5)
+            Waited.Restart()
             Do
-            Loop Until USB_I2C.BytesToRead >= 1
+            Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
             USB_I2C.Read(buf, 0, 1)
             ' A reply of 0 becomes status &HF0, and any other reply becomes 1.
             If buf(0) = 0 Then
@@ -235,8 +243,9 @@ Public Class OpticsDevice
             buf(3) = 1              'one byte at a time
             buf(4) = DataToWrite
             USB_I2C.Write(buf, 0, 5)
+            Waited.Restart()
             Do
-            Loop Until USB_I2C.BytesToRead >= 1
+            Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
             USB_I2C.Read(buf, 0, 1)
             If buf(0) = 0 Then
                 ReceLine(256) = &HF0
@@ -274,8 +283,8 @@ Public Class OpticsDevice
         End Try
 
 
-        ' This timeout applies to Read calls. Each Read below is preceded by a loop that waits for
-        ' the reply bytes.
+        ' This timeout applies to Read calls and to the loop before each Read that waits for the
+        ' reply bytes.
         USB_I2C.ReadTimeout = 500
 
         '*** Initiate communications properly ***
@@ -289,8 +298,9 @@ Public Class OpticsDevice
         ' a later BytesToRead check.
         USB_I2C.Write(buffer, 0, 3)
 
+        Waited.Restart()
         Do
-        Loop Until USB_I2C.BytesToRead >= 2
+        Loop Until USB_I2C.BytesToRead >= 2 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
         USB_I2C.Read(buffer, 0, 2)
 
@@ -300,8 +310,9 @@ Public Class OpticsDevice
         buffer(3) = &HB0
 
         USB_I2C.Write(buffer, 0, 4)
+        Waited.Restart()
         Do
-        Loop Until USB_I2C.BytesToRead >= 2
+        Loop Until USB_I2C.BytesToRead >= 2 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
         USB_I2C.Read(buffer, 0, 2)
 
@@ -312,8 +323,9 @@ Public Class OpticsDevice
 
         USB_I2C.Write(buffer, 0, 4)
 
+        Waited.Restart()
         Do
-        Loop Until USB_I2C.BytesToRead >= 3
+        Loop Until USB_I2C.BytesToRead >= 3 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
 
         USB_I2C.Read(buffer, 0, 3)
         Threading.Thread.Sleep(1000)
@@ -331,8 +343,9 @@ Public Class OpticsDevice
         buffer(0) = &H63
         buffer(1) = &H0
         USB_I2C.Write(buffer, 0, 2)
+        Waited.Restart()
         Do
-        Loop Until USB_I2C.BytesToRead >= 1
+        Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
         ' The ack is read though unused, so it cannot be taken as the reply to the next command.
         USB_I2C.Read(buffer, 0, 1)
 
@@ -348,8 +361,9 @@ Public Class OpticsDevice
         buffer(0) = &H63
         buffer(1) = &H3
         USB_I2C.Write(buffer, 0, 2)
+        Waited.Restart()
         Do
-        Loop Until USB_I2C.BytesToRead >= 1
+        Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
         USB_I2C.Read(buffer, 0, 1)
 
         Dim AckNack As Byte = buffer(0)
@@ -373,8 +387,9 @@ Public Class OpticsDevice
         buffer(3) = 1
         buffer(4) = QSFPPageNum
         USB_I2C.Write(buffer, 0, 5)
+        Waited.Restart()
         Do
-        Loop Until USB_I2C.BytesToRead >= 1
+        Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
         USB_I2C.Read(buffer, 0, 1)
         Dim AckNack As Byte = buffer(0)
         Threading.Thread.Sleep(50)

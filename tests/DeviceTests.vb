@@ -71,7 +71,10 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
-    Public Sub InitDeviceReturns1ForAPortThatCannotBeOpened()
+    Public Sub InitDeviceReturns1ForAPortThatCannotBeOpenedAndTimesOutOnOneThatDoesNotAnswer()
         Assert.Equal(1, New OpticsDevice().InitDevice("COM99"))
+        ' A new pseudo-terminal that nothing answers on, as a STARpod that stops answering.
+        Dim Init = Task.Run(Function() New OpticsDevice().InitDevice("/dev/ptmx"))
+        Assert.IsType(Of TimeoutException)(Assert.Throws(Of AggregateException)(Function() Init.Wait(5000)).InnerException)
     End Sub
 End Class
