@@ -266,8 +266,6 @@ Public Class OpticsDevice
     ''' port name can be reopened.
     ''' </summary>
     Public Function InitDevice(ByVal ComPortNum As String) As Byte
-        Dim OpenPortError As Byte
-
         '*** Terminates Open port connection ***
         If (USB_I2C.IsOpen = True) Then
             USB_I2C.Close()
@@ -278,8 +276,7 @@ Public Class OpticsDevice
             ' 19200 baud, 8 data bits, no parity, two stop bits.
             USB_I2C = My.Computer.Ports.OpenSerialPort(ComPortNum, 19200, IO.Ports.Parity.None, 8, IO.Ports.StopBits.Two)
         Catch
-            OpenPortError = 1
-            Return OpenPortError
+            Return 1
         End Try
 
 
