@@ -346,8 +346,6 @@ Public Class OpticsDevice
         ' The ack is read though unused, so it cannot be taken as the reply to the next command.
         USB_I2C.Read(buffer, 0, 1)
 
-        Dim AckNack As Byte = buffer(0)
-
         Threading.Thread.Sleep(6)
 
     End Sub
@@ -363,8 +361,6 @@ Public Class OpticsDevice
         Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
         USB_I2C.Read(buffer, 0, 1)
 
-        Dim AckNack As Byte = buffer(0)
-
         Threading.Thread.Sleep(6)
 
     End Sub
@@ -375,7 +371,6 @@ Public Class OpticsDevice
     ''' write frame AccessDevice uses. Later reads of registers 128-255 come from that page.
     ''' </summary>
     Public Sub SetQSFPPageNumber(ByVal QSFPPageNum As Byte)
-        Dim ReceLine(256) As Byte
         Dim buffer(400) As Byte
 
         buffer(0) = &H55
@@ -388,7 +383,6 @@ Public Class OpticsDevice
         Do
         Loop Until USB_I2C.BytesToRead >= 1 OrElse Waited.ElapsedMilliseconds >= USB_I2C.ReadTimeout
         USB_I2C.Read(buffer, 0, 1)
-        Dim AckNack As Byte = buffer(0)
         Threading.Thread.Sleep(50)
     End Sub
 
